@@ -248,7 +248,7 @@ Partial Class frmMain
         Me.btnHtmRemove.FlatStyle = System.Windows.Forms.FlatStyle.System
         Me.btnHtmRemove.Location = New System.Drawing.Point(248, 230)
         Me.btnHtmRemove.Name = "btnHtmRemove"
-        Me.btnHtmRemove.Size = New System.Drawing.Size(79, 21)
+        Me.btnHtmRemove.Size = New System.Drawing.Size(79, 23)
         Me.btnHtmRemove.TabIndex = 3
         Me.btnHtmRemove.Text = "Remove"
         '
@@ -296,7 +296,7 @@ Partial Class frmMain
         Me.btnRemove.FlatStyle = System.Windows.Forms.FlatStyle.System
         Me.btnRemove.Location = New System.Drawing.Point(250, 224)
         Me.btnRemove.Name = "btnRemove"
-        Me.btnRemove.Size = New System.Drawing.Size(79, 21)
+        Me.btnRemove.Size = New System.Drawing.Size(79, 23)
         Me.btnRemove.TabIndex = 8
         Me.btnRemove.Text = "Remove"
         '
@@ -324,7 +324,7 @@ Partial Class frmMain
         Me.btnAdd.FlatStyle = System.Windows.Forms.FlatStyle.System
         Me.btnAdd.Location = New System.Drawing.Point(168, 224)
         Me.btnAdd.Name = "btnAdd"
-        Me.btnAdd.Size = New System.Drawing.Size(79, 21)
+        Me.btnAdd.Size = New System.Drawing.Size(79, 23)
         Me.btnAdd.TabIndex = 6
         Me.btnAdd.Text = "Add..."
         '
@@ -507,7 +507,7 @@ Partial Class frmMain
         Me.btnPicPath.FlatStyle = System.Windows.Forms.FlatStyle.System
         Me.btnPicPath.Location = New System.Drawing.Point(206, 58)
         Me.btnPicPath.Name = "btnPicPath"
-        Me.btnPicPath.Size = New System.Drawing.Size(79, 21)
+        Me.btnPicPath.Size = New System.Drawing.Size(79, 23)
         Me.btnPicPath.TabIndex = 0
         Me.btnPicPath.Text = "Browse..."
         '
@@ -547,7 +547,7 @@ Partial Class frmMain
         Me.btnColor.FlatStyle = System.Windows.Forms.FlatStyle.System
         Me.btnColor.Location = New System.Drawing.Point(206, 32)
         Me.btnColor.Name = "btnColor"
-        Me.btnColor.Size = New System.Drawing.Size(79, 21)
+        Me.btnColor.Size = New System.Drawing.Size(79, 23)
         Me.btnColor.TabIndex = 0
         Me.btnColor.Text = "Select..."
         '

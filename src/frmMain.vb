@@ -293,6 +293,27 @@ Handles btnTopLeft.Click, btnMiddleLeft.Click, btnBottomLeft.Click, btnTopCenter
         Next
     End Sub
 
+    Private Sub AdvancedWizard1_Finish(ByVal sender As Object, ByVal e As System.EventArgs)
+        If wpHtm.Visible Then
+            ' Page 1 applies the saved desktop that is selected.
+            ActiveDesktop.ApplyPage(FilePath & Path.DirectorySeparatorChar & livHTM.SelectedItems(0).Text)
+            Return
+        End If
+        oWriteHTM = New WriteHTM(FilePath & Path.DirectorySeparatorChar & livSwfFile.SelectedItems(0).Text)
+        GetAlign()
+        oWriteHTM.SetStretch = radStretch.Checked
+        oWriteHTM.SetBackColor = lblColor.BackColor
+        If chkPicture.Checked Then
+            oWriteHTM.SetPicture = txtPicPath.Text
+            If radPicTile.Checked Then
+                oWriteHTM.SetPicAlign = WriteHTM.PicAlign.Tile
+            ElseIf radPicCenter.Checked Then
+                oWriteHTM.SetPicAlign = WriteHTM.PicAlign.Center
+            End If
+        End If
+        ActiveDesktop.ApplyPage(oWriteHTM.Write())
+    End Sub
+
     Private Sub AdvancedWizard1_Cancel(ByVal sender As Object, ByVal e As System.EventArgs) Handles AdvancedWizard1.Cancel
         Application.Exit()
     End Sub

@@ -15,10 +15,7 @@ Public Class frmTrailTip
     End Sub
 
     Private Sub llPurchase_LinkClicked(ByVal sender As Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles llPurchase.LinkClicked
-        Try
-            System.Diagnostics.Process.Start(ainfo.BuyNowLink)
-        Catch
-        End Try
+        OpenLink(ainfo.BuyNowLink)
     End Sub
 
     Private Sub llContinue_LinkClicked(ByVal sender As Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles llContinue.LinkClicked
