@@ -37,10 +37,10 @@ Public Class WriteHTM
 
     ' Writes the page and returns its path.
     Public Function Write() As String
-        Dim Header As New ReadSWFHeader(SWFFile)
         Dim BGColor As String = "#" & SetBackColor.ToArgb.ToString("X8").Substring(2)
         Dim Width As String = "100%", Height As String = "100%"
         If Not SetStretch Then
+            Dim Header As New ReadSWFHeader(SWFFile)
             Width = CStr(Header.Width)
             Height = CStr(Header.Height)
         End If
