@@ -116,8 +116,14 @@ Public Class frmMain
             Dim SWFFile, FileTitle As String
             For Each SWFFile In OpenFileDialog1.FileNames
                 FileTitle = Path.GetFileName(SWFFile)
-                ' Copies into FilePath and overwrites any file of the same name.
-                System.IO.File.Copy(SWFFile, FilePath & Path.DirectorySeparatorChar & FileTitle, True)
+                ' Copies into FilePath and overwrites any file of the same name, unless the picked file
+                ' is that file already. An entry of the same name is replaced, not repeated.
+                If Path.GetFullPath(SWFFile) <> Path.GetFullPath(FilePath & Path.DirectorySeparatorChar & FileTitle) Then
+                    System.IO.File.Copy(SWFFile, FilePath & Path.DirectorySeparatorChar & FileTitle, True)
+                End If
+                For Each Item As ListViewItem In livSwfFile.Items
+                    If Item.Text = FileTitle Then Item.Remove() : Exit For
+                Next
                 ' livSwfFile is single-select, so selecting the new item deselects the previous
                 ' one. SelectedItems(0) is then the item just added.
                 livSwfFile.Items.Add(FileTitle, 0).Selected = True
@@ -177,6 +183,7 @@ Handles btnTopLeft.Click, btnMiddleLeft.Click, btnBottomLeft.Click, btnTopCenter
     Private Sub AdvancedWizard1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles AdvancedWizard1.Load
         AdvancedWizard1.FinishButtonEnabled = False
         Dim HTMFile As String
+        radUseDesktop.Enabled = False
         For Each HTMFile In Directory.GetFiles(FilePath, "*.htm")
             ' Saved desktops can be reopened only if at least one HTM file has a matching SWF.
             If IO.File.Exists(FilePath & Path.DirectorySeparatorChar & Path.GetFileNameWithoutExtension(HTMFile) & ".swf") Then
@@ -184,6 +191,7 @@ Handles btnTopLeft.Click, btnMiddleLeft.Click, btnBottomLeft.Click, btnTopCenter
                 Exit For
             End If
         Next
+        If Not radUseDesktop.Enabled Then radNewDesktop.Checked = True
     End Sub
 
     Private Sub AdvancedWizard1_Next(ByVal sender As Object, ByVal e As ScbSoftware.Windows.Forms.WizardEventArgs) Handles AdvancedWizard1.Next

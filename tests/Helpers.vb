@@ -106,8 +106,9 @@ Module Helpers
         Ticker.Start()
         Action()
         Ticker.Stop()
-        ' Disposed here, before their owner is: Mono's finalizer would lay out a disposed owner.
-        For Each Dialog As Form In Seen
+        ' Disposed here, before their owner is: Mono's finalizer would lay out a disposed owner. A
+        ' common dialog keeps its form for its next ShowDialog.
+        For Each Dialog As Form In Seen.Where(Function(f) f.GetType().DeclaringType IsNot GetType(CommonDialog))
             Dialog.Dispose()
         Next
         Return Captions

@@ -64,18 +64,22 @@ Public Class WizardTests
         Assert.False(File.Exists(Movie))
         Assert.Equal({"fake.swf"}, Main.livSwfFile.Items.Cast(Of ListViewItem).Select(Function(i) i.Text))
 
-        ' Add... copies the picked movie in and selects it.
+        ' Add... copies the picked movie in and selects it. Picked again, or picked from FilePath
+        ' itself, it keeps one entry and its content.
         Dim Picked As String = Path.Combine(Path.GetTempPath(), "added.swf")
         File.WriteAllBytes(Picked, Red)
-        AnswerDialogs(Sub() Main.btnAdd.PerformClick(),
-            Sub(Dialog As Form)
-                Dialog.Controls.OfType(Of ComboBox).First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown).Text = Picked
-                FindButton(Dialog, "Open").PerformClick()
-            End Sub)
-        Application.DoEvents()
-        Assert.True(File.Exists(Path.Combine(FilePath, "added.swf")))
-        Assert.Equal("added.swf", Main.livSwfFile.SelectedItems(0).Text)
-        Assert.Equal("Valid: True", Main.txtFileInfo.Lines(0))
+        For Each Pick As String In {Picked, Picked, Path.Combine(FilePath, "added.swf")}
+            AnswerDialogs(Sub() Main.btnAdd.PerformClick(),
+                Sub(Dialog As Form)
+                    Dialog.Controls.OfType(Of ComboBox).First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown).Text = Pick
+                    FindButton(Dialog, "Open").PerformClick()
+                End Sub)
+            Application.DoEvents()
+            Assert.Equal(Red, File.ReadAllBytes(Path.Combine(FilePath, "added.swf")))
+            Assert.Equal({"added.swf", "fake.swf"}, Main.livSwfFile.Items.Cast(Of ListViewItem).Select(Function(i) i.Text))
+            Assert.Equal("added.swf", Main.livSwfFile.SelectedItems(0).Text)
+            Assert.Equal("Valid: True", Main.txtFileInfo.Lines(0))
+        Next
     End Sub
 
     <Fact>
@@ -150,6 +154,10 @@ Public Class WizardTests
         Assert.False(File.Exists(Saved))
         Assert.Empty(Main.livHTM.Items)
         Assert.False(FindButton(Main, "&Apply").Enabled)
+        ' With none left, page 0 offers only a new desktop again.
+        Go("< Back")
+        Assert.False(Main.radUseDesktop.Enabled)
+        Assert.True(Main.radNewDesktop.Checked)
     End Sub
 
     <Fact>
