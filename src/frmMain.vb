@@ -113,13 +113,14 @@ Public Class frmMain
         OpenFileDialog1.Filter = "Flash File (*.SWF)|*.SWF"
         OpenFileDialog1.Multiselect = True
         If OpenFileDialog1.ShowDialog() = Windows.Forms.DialogResult.OK Then
-            Dim SWFFile, FileTitle As String
+            Dim SWFFile, FileTitle, Target As String
             For Each SWFFile In OpenFileDialog1.FileNames
                 FileTitle = Path.GetFileName(SWFFile)
+                Target = FilePath & Path.DirectorySeparatorChar & FileTitle
                 ' Copies into FilePath and overwrites any file of the same name, unless the picked file
                 ' is that file already. An entry of the same name is replaced, not repeated.
-                If Path.GetFullPath(SWFFile) <> Path.GetFullPath(FilePath & Path.DirectorySeparatorChar & FileTitle) Then
-                    System.IO.File.Copy(SWFFile, FilePath & Path.DirectorySeparatorChar & FileTitle, True)
+                If Path.GetFullPath(SWFFile) <> Path.GetFullPath(Target) Then
+                    System.IO.File.Copy(SWFFile, Target, True)
                 End If
                 For Each Item As ListViewItem In livSwfFile.Items
                     If Item.Text = FileTitle Then Item.Remove() : Exit For
