@@ -175,7 +175,7 @@ Handles btnTopLeft.Click, btnMiddleLeft.Click, btnBottomLeft.Click, btnTopCenter
         End If
     End Sub
 
-    Private Sub chkColor_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chkPicture.CheckedChanged
+    Private Sub chkPicture_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chkPicture.CheckedChanged
         grbPicture.Enabled = chkPicture.Checked
         AdvancedWizard1.NextButtonEnabled = chkPicture.Checked
         AdvancedWizard1.FinishButtonEnabled = Not chkPicture.Checked
@@ -266,7 +266,7 @@ Handles btnTopLeft.Click, btnMiddleLeft.Click, btnBottomLeft.Click, btnTopCenter
                 End If
                 grbAlign.Visible = radOriginalSize.Checked
             Case 4
-                chkColor_CheckedChanged(sender, e)
+                chkPicture_CheckedChanged(sender, e)
                 ' Each entry to page 4 resets the shown colour to the SWF's own background,
                 ' replacing an earlier pick.
                 lblColor.BackColor = oReadSWFHeader.BackColor
