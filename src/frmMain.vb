@@ -147,13 +147,13 @@ Public Class frmMain
         grbAlign.Visible = radOriginalSize.Checked
     End Sub
 
-    Private Sub btnBottomCenter_Click(ByVal sender As Object, ByVal e As System.EventArgs) _
+    Private Sub btnAlign_Click(ByVal sender As Object, ByVal e As System.EventArgs) _
 Handles btnTopLeft.Click, btnMiddleLeft.Click, btnBottomLeft.Click, btnTopCenter.Click, btnMiddleCenter.Click, btnBottomCenter.Click, btnTopRight.Click, btnMiddleRight.Click, btnBottomRight.Click
-        Dim tmp
+        Dim AlignButton
         ' The chosen alignment is marked only by Flat style. GetAlign reads it back, and the
         ' designer starts with btnMiddleCenter flat.
-        For Each tmp In grbAlign.Controls
-            tmp.FlatStyle = System.Windows.Forms.FlatStyle.Standard
+        For Each AlignButton In grbAlign.Controls
+            AlignButton.FlatStyle = System.Windows.Forms.FlatStyle.Standard
         Next
         sender.FlatStyle = System.Windows.Forms.FlatStyle.Flat
     End Sub
@@ -274,11 +274,11 @@ Handles btnTopLeft.Click, btnMiddleLeft.Click, btnBottomLeft.Click, btnTopCenter
     End Sub
 
     Private Sub GetAlign()
-        Dim tmp, ButtonName
-        For Each tmp In grbAlign.Controls
+        Dim AlignButton, ButtonName
+        For Each AlignButton In grbAlign.Controls
             ' If no button is flat, SetFlashAlign is left unchanged.
-            If tmp.FlatStyle = System.Windows.Forms.FlatStyle.Flat Then
-                ButtonName = tmp.Name
+            If AlignButton.FlatStyle = System.Windows.Forms.FlatStyle.Flat Then
+                ButtonName = AlignButton.Name
                 If ButtonName = "btnTopLeft" Then
                     oWriteHTM.SetFlashAlign = WriteHTM.FlashAlign.TopLeft
                 ElseIf ButtonName = "btnMiddleLeft" Then
