@@ -26,23 +26,23 @@ Public Class frmMain
         Application.Exit()
     End Sub
 
-    Private Sub DelSelFile(ByVal ListViewName As ListView)
+    Private Sub DelSelFile(ByVal FileList As ListView)
         ' Deletes the file on disk before the list item is removed. The caller must ensure an item
         ' is selected, or SelectedItems(0) throws.
-        File.Delete(FilePath & Path.DirectorySeparatorChar & ListViewName.SelectedItems(0).Text)
-        Dim ItemIndex As Int16 = ListViewName.SelectedItems(0).Index
-        ListViewName.SelectedItems(0).Remove()
-        If ListViewName.Items.Count <> 0 Then
+        File.Delete(FilePath & Path.DirectorySeparatorChar & FileList.SelectedItems(0).Text)
+        Dim ItemIndex As Int16 = FileList.SelectedItems(0).Index
+        FileList.SelectedItems(0).Remove()
+        If FileList.Items.Count <> 0 Then
             ' Selects the item that moved into the removed slot. If the last item was removed, the
             ' top item is selected instead.
-            If ItemIndex <> ListViewName.Items.Count Then
-                ListViewName.Items(ItemIndex).Selected = True
+            If ItemIndex <> FileList.Items.Count Then
+                FileList.Items(ItemIndex).Selected = True
             Else
-                ListViewName.TopItem.Selected = True
+                FileList.TopItem.Selected = True
             End If
         Else
             ' An empty list disables Remove and the wizard button that depends on it.
-            LivFileSelIsNothing(ListViewName.Name)
+            LivFileSelIsNothing(FileList.Name)
         End If
     End Sub
     Private Sub LivFileSelIsNothing(ByVal ListViewName As String)
@@ -86,15 +86,15 @@ Public Class frmMain
 
     Private Sub SWFInfoAndPreview(ByVal SWFFile As String)
         oReadSWFHeader = New ReadSWFHeader(SWFFile)
-        Dim a(6) As String
-        a(0) = "Valid: " & oReadSWFHeader.Valid
-        a(1) = "Compressed: " & oReadSWFHeader.Compressed
-        a(2) = "Version: " & oReadSWFHeader.Version
-        a(3) = "Length(Byte): " & oReadSWFHeader.Size
-        a(4) = "Size(Pixels): " & oReadSWFHeader.Width & " * " & oReadSWFHeader.Height
-        a(5) = "FrameRate: " & oReadSWFHeader.FrameRate
-        a(6) = "FrameCount: " & oReadSWFHeader.FrameCount
-        txtFileInfo.Lines = a
+        Dim Info(6) As String
+        Info(0) = "Valid: " & oReadSWFHeader.Valid
+        Info(1) = "Compressed: " & oReadSWFHeader.Compressed
+        Info(2) = "Version: " & oReadSWFHeader.Version
+        Info(3) = "Length(Byte): " & oReadSWFHeader.Size
+        Info(4) = "Size(Pixels): " & oReadSWFHeader.Width & " * " & oReadSWFHeader.Height
+        Info(5) = "FrameRate: " & oReadSWFHeader.FrameRate
+        Info(6) = "FrameCount: " & oReadSWFHeader.FrameCount
+        txtFileInfo.Lines = Info
         ' Drops the alpha byte from the ARGB hex. For example, opaque red FFFF0000 becomes
         ' "FF0000", the RRGGBB form BGColor takes.
         AxShockwaveFlash1.BGColor = oReadSWFHeader.BackColor.ToArgb.ToString("X").Substring(2)
